@@ -9,12 +9,42 @@ Imports System.Windows.Forms
 ''' </summary>
 Module Aiuto
 
-    ' Il form come lo vede l'utente, con Load già eseguito
+    ' Le finestre di messaggio già chiuse e i testi di quelle aperte durante Messaggi
+    Private ReadOnly chiuse As New List(Of Form)
+    Private testi As New List(Of String)
+
+    ''' <summary>
+    ''' The form as the user sees it, Load included. Its timer closes every message box, so that no
+    ''' test ever waits on one.
+    ''' </summary>
     Function NuovoForm() As frmTraduzione
         Dim f As New frmTraduzione
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, AddressOf ChiudiMessaggi
+        AddHandler f.FormClosed, Sub() t.Dispose()
+        t.Start()
         f.Show()
         Application.DoEvents()
         Return f
+    End Function
+
+    ' Chiude ogni MessageBoxForm di Mono senza premere alcun pulsante e ne conserva il testo
+    Private Sub ChiudiMessaggi(sender As Object, e As EventArgs)
+        For Each fr As Form In Application.OpenForms.Cast(Of Form).ToList()
+            Dim campo = fr.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If campo IsNot Nothing AndAlso Not chiuse.Contains(fr) Then
+                chiuse.Add(fr)
+                testi.Add(CStr(campo.GetValue(fr)))
+                fr.Close()
+            End If
+        Next
+    End Sub
+
+    ' I testi delle finestre di messaggio mostrate da azione, in ordine
+    Function Messaggi(azione As Action) As List(Of String)
+        testi = New List(Of String)
+        azione()
+        Return testi
     End Function
 
     ' File nella cartella di lavoro
@@ -22,34 +52,9 @@ Module Aiuto
         Return IO.Path.Combine(GetWorkingFolder(), nome)
     End Function
 
-    ' Chiama un membro privato del form
+    ' Chiama un membro non pubblico del form
     Function Chiama(f As frmTraduzione, nome As String, ParamArray argomenti() As Object) As Object
         Return GetType(frmTraduzione).GetMethod(nome, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(f, argomenti)
-    End Function
-
-    ''' <summary>
-    ''' Runs azione and closes each message box it shows (Mono's MessageBoxForm), answering none of
-    ''' its buttons. Returns their texts in order.
-    ''' </summary>
-    Function Messaggi(azione As Action) As List(Of String)
-        Dim testi As New List(Of String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each fr As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                   Dim campo = fr.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                   If campo IsNot Nothing Then
-                                       testi.Add(CStr(campo.GetValue(fr)))
-                                       fr.Close()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            azione()
-        Finally
-            t.Dispose()
-        End Try
-        Return testi
     End Function
 
     ' Scrive un file temporaneo e ne restituisce il nome

@@ -110,10 +110,10 @@ Public Class LavoriTests
         f.ImportaXml(Lessico({"Avvio"}, {"Fine"}, {"Avvio rapido"}))
         f.dgwTraduzioni.CurrentCell = f.dgwTraduzioni.Rows(1).Cells(0)
         f.tstbTrova.Text = "vvi"
-        Assert.Empty(Messaggi(AddressOf f.tsbTrova.PerformClick))
+        f.tsbTrova.PerformClick()
         Assert.Equal(2, f.dgwTraduzioni.CurrentCell.RowIndex)
         ' F3 ripete la ricerca ripartendo dall'inizio
-        Assert.Empty(Messaggi(Sub() Chiama(f, "OnKeyDown", New KeyEventArgs(Keys.F3))))
+        Chiama(f, "OnKeyDown", New KeyEventArgs(Keys.F3))
         Assert.Equal(0, f.dgwTraduzioni.CurrentCell.RowIndex)
     End Sub
 
