@@ -13,14 +13,19 @@ Module Generale
         GetWorkingFolder = My.Application.Info.DirectoryPath
     End Function
 
+    ' Il file di log nella cartella di lavoro
+    Private Function PercorsoLog() As String
+        PercorsoLog = GetWorkingFolder() & "\" & mcstNomeLog
+    End Function
+
     ' Cancello il log dell'ultima esecuzione
     Public Sub ClearLog()
-        If My.Computer.FileSystem.FileExists(GetWorkingFolder() & "\" & mcstNomeLog) Then My.Computer.FileSystem.DeleteFile(GetWorkingFolder() & "\" & mcstNomeLog)
+        If My.Computer.FileSystem.FileExists(PercorsoLog()) Then My.Computer.FileSystem.DeleteFile(PercorsoLog())
     End Sub
 
     ' Aggiungo una riga al log
     Public Sub WriteLog(Testo As String)
-        My.Computer.FileSystem.WriteAllText(GetWorkingFolder() & "\" & mcstNomeLog, Testo & vbCrLf, True)
+        My.Computer.FileSystem.WriteAllText(PercorsoLog(), Testo & vbCrLf, True)
     End Sub
 
 End Module

@@ -15,8 +15,6 @@ Namespace My.Resources
 
         Private resourceMan As Global.System.Resources.ResourceManager
 
-        Private resourceCulture As Global.System.Globalization.CultureInfo
-
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
@@ -27,61 +25,51 @@ Namespace My.Resources
             End Get
         End Property
 
-        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)> _
-        Friend Property Culture() As Global.System.Globalization.CultureInfo
-            Get
-                Return resourceCulture
-            End Get
-            Set(ByVal value As Global.System.Globalization.CultureInfo)
-                resourceCulture = value
-            End Set
-        End Property
-
         Friend ReadOnly Property ApriDatabase() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("ApriDatabase", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("ApriDatabase"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property SalvaDatabase() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("SalvaDatabase", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("SalvaDatabase"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property UnioneFrasi() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("UnioneFrasi", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("UnioneFrasi"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property ImportaXML() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("ImportaXML", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("ImportaXML"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property EsportaXML() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("EsportaXML", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("EsportaXML"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property VerificaTraduzione() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("VerificaTraduzione", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("VerificaTraduzione"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property Trova() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("Trova", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("Trova"), System.Drawing.Bitmap)
             End Get
         End Property
 
         Friend ReadOnly Property TraduciFrasi() As System.Drawing.Bitmap
             Get
-                Return CType(ResourceManager.GetObject("TraduciFrasi", resourceCulture), System.Drawing.Bitmap)
+                Return CType(ResourceManager.GetObject("TraduciFrasi"), System.Drawing.Bitmap)
             End Get
         End Property
 
