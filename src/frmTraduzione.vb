@@ -191,6 +191,8 @@ Public Class frmTraduzione
         ' designer, so ColumnsUpdate does not run before a grid exists. ColumnsUpdate maps item 1
         ' to grid column 1 and item 2 to column 5.
         tscLingue.ComboBox.SelectedIndex = 0
+        ' ToolStripTextBox ricerca: sotto Mono, vuota, verrebbe disposta larga 0 come il suo testo
+        tstbTrova.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         '------------------------------------------------
 
 

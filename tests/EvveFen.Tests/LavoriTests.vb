@@ -109,6 +109,8 @@ Public Class LavoriTests
         Dim f = NuovoForm()
         f.ImportaXml(Lessico({"Avvio"}, {"Fine"}, {"Avvio rapido"}))
         f.dgwTraduzioni.CurrentCell = f.dgwTraduzioni.Rows(1).Cells(0)
+        ' la casella di ricerca, vuota, deve poter ricevere il testo
+        Assert.True(f.tstbTrova.Width >= 100, "larga " & f.tstbTrova.Width)
         f.tstbTrova.Text = "vvi"
         f.tsbTrova.PerformClick()
         Assert.Equal(2, f.dgwTraduzioni.CurrentCell.RowIndex)
