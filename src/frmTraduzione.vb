@@ -235,6 +235,7 @@ Public Class frmTraduzione
         Dim xmlDoc As New System.Xml.XmlDocument
         Dim Nodo_lexicon As System.Xml.XmlElement
         Dim Nodo_lexicon_string As System.Xml.XmlElement
+        Dim dtTraduzioniPrecedente As Data.DataTable = dtTraduzioni
 
         ' Non risolviamo entità esterne
         xmlDoc.XmlResolver = Nothing
@@ -246,14 +247,12 @@ Public Class frmTraduzione
 
             ' Apro il file XML e cerco il nodo Lexicon
             xmlDoc.Load(NomeFile)
-            ' Index 1 expects exactly one node, normally the XML declaration as EsportaXml writes
-            ' it, before the lexicon element. A node at that position that is not an element fails
-            ' the cast and lands in the outer Catch.
-            Nodo_lexicon = xmlDoc.ChildNodes(1)
+            ' The root element is the lexicon, with or without the XML declaration before it.
+            Nodo_lexicon = xmlDoc.DocumentElement
 
             ' The table is replaced before any node is read, so an import never mixes with earlier
-            ' rows. After a failure mid-import the grid stays unbound, while dtTraduzioni keeps
-            ' the rows read so far; SalvaDatabase writes whatever dtTraduzioni holds.
+            ' rows. After a failure, dtTraduzioni gets back the table it held before and the grid
+            ' shows it again, so SalvaDatabase never writes the rows read so far.
             Try
 
 
@@ -283,11 +282,14 @@ Public Class frmTraduzione
 
 
             Catch ex As Exception
+                dtTraduzioni = dtTraduzioniPrecedente
+                If Not dtTraduzioni Is Nothing Then ConfiguraTabellaTraduzioni()
                 slblMessaggi.Text = "Importazione fallita"
                 MsgBox("Errore elaborazione Nodo_lexicon_string. " & ex.Message, MsgBoxStyle.Critical, Application.ProductName)
             End Try
 
         Catch
+            If Not dtTraduzioni Is Nothing Then ConfiguraTabellaTraduzioni()
             slblMessaggi.Text = "Errore apertura file XML"
             MsgBox("Errore apertura file XML", MsgBoxStyle.Critical, Application.ProductName)
         End Try
@@ -398,11 +400,12 @@ Public Class frmTraduzione
 
     ''' <summary>
     ''' A missing database file does nothing and shows no message. Rows are read through the primary
-    ''' key, so a duplicate key fails the whole read.
+    ''' key, so a duplicate key fails the whole read, and the table loaded before stays in use.
     ''' </summary>
     Private Sub tsbApriDatabase_Click(sender As System.Object, e As System.EventArgs) Handles tsbApriDatabase.Click
 
         Dim strDatabasePathFileName As String
+        Dim dtTraduzioniPrecedente As Data.DataTable = dtTraduzioni
 
         ' Cerco il database nella cartella di lavoro
         strDatabasePathFileName = GetWorkingFolder() & "\" & mcstNomeDatabase
@@ -428,6 +431,7 @@ Public Class frmTraduzione
                 slblMessaggi.Text = "Pronto"
 
             Catch
+                dtTraduzioni = dtTraduzioniPrecedente
                 slblMessaggi.Text = "Errore lettura file """ & strDatabasePathFileName & """"
                 MsgBox("Errore lettura file """ & strDatabasePathFileName & """", MsgBoxStyle.Critical, Application.ProductName)
             End Try
@@ -1154,9 +1158,7 @@ Public Class frmTraduzione
 
         ' create declaration 
         xmlDoc = New System.Xml.XmlDocument()
-        ' XmlDocument.Save writes the file in the encoding named here. Keeping the declaration as
-        ' the first child also places lexicon at ChildNodes(1), which ImportaXml relies on when
-        ' the file is read back.
+        ' XmlDocument.Save writes the file in the encoding named here.
         xmlDeclaration = xmlDoc.CreateXmlDeclaration("1.0", "UTF-16", String.Empty)
         xmlDoc.AppendChild(xmlDeclaration)
 

@@ -35,6 +35,9 @@ Public Class LavoriTests
         Assert.Equal({"Avvio ciclo|Cycle start||Zyklusstart|||Avvio" & Chr(1) & "ciclo", "Fine|||||Конец|Fine"}, Righe(f))
         Assert.Equal("Pronto", f.slblMessaggi.Text)
         Assert.True(f.tsbEsportaXml.Enabled)
+        ' Anche senza dichiarazione XML
+        f.ImportaXml(FileTemp(XElement.Load(Lessico({"Pausa", "en", "Break"})).ToString()))
+        Assert.Equal({"Pausa|Break|||||Pausa"}, Righe(f))
     End Sub
 
     <Fact>

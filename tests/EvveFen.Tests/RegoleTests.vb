@@ -19,10 +19,14 @@ Public Class RegoleTests
     <Fact>
     Public Sub Importa_FileRotti()
         Dim f = NuovoForm()
+        f.ImportaXml(Lessico({"Avvio"}))
         Assert.Equal({"Errore apertura file XML"}, Messaggi(Sub() f.ImportaXml(FileTemp("non è XML"))))
         Assert.Equal("Errore apertura file XML", f.slblMessaggi.Text)
+        ' La tabella caricata prima torna nella griglia, e resta quella da salvare
+        Assert.Equal({"Avvio||||||Avvio"}, Righe(f))
         Assert.Single(Messaggi(Sub() f.ImportaXml(FileTemp("<?xml version=""1.0""?><lexicon><!-- nota --></lexicon>"))))
         Assert.Equal("Importazione fallita", f.slblMessaggi.Text)
+        Assert.Equal({"Avvio||||||Avvio"}, Righe(f))
     End Sub
 
     <Fact>
@@ -46,6 +50,17 @@ Public Class RegoleTests
         f.tsbApriDatabase.PerformClick()
         Assert.Null(f.dgwTraduzioni.DataSource)
         Assert.False(f.tsbSalvaDatabase.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Database_ErroriDiLettura()
+        Dim f = NuovoForm()
+        f.ImportaXml(Lessico({"Avvio"}))
+        ' Un database con una chiave ripetuta non si apre e la tabella caricata resta quella da salvare
+        IO.File.Copy(Database({"Uno"}, {"Uno"}), Lavoro("EvveFenDB.xml"), True)
+        Assert.Single(Messaggi(AddressOf f.tsbApriDatabase.PerformClick))
+        Messaggi(AddressOf f.tsbSalvaDatabase.PerformClick)
+        Assert.Equal({"Avvio"}, XDocument.Load(Lavoro("EvveFenDB.xml")).Root.Elements("Traduzioni").Select(Function(t) t.<it>.Value))
     End Sub
 
     <Fact>
