@@ -540,7 +540,8 @@ Public Class frmTraduzione
 
     ''' <summary>
     ''' Returns True only after a successful write. With no table loaded it returns the default
-    ''' False without writing. The file is overwritten each time, with the schema embedded.
+    ''' False without writing. The file is overwritten each time, with the schema embedded. A failed
+    ''' write is shown to the user, also from autosave and on closing.
     ''' </summary>
     Private Function SalvaDatabase() As Boolean
 
@@ -559,6 +560,7 @@ Public Class frmTraduzione
 
             Catch
                 SalvaDatabase = False
+                MsgBox("Errore scrittura file """ & strDatabasePathFileName & """", MsgBoxStyle.Critical, Application.ProductName)
 
             End Try
 
@@ -1244,7 +1246,11 @@ Public Class frmTraduzione
         End With
 
 
-        xmlDoc.Save(NomeFile)
+        Try
+            xmlDoc.Save(NomeFile)
+        Catch
+            MsgBox("Errore scrittura file """ & NomeFile & """", MsgBoxStyle.Critical, Application.ProductName)
+        End Try
 
     End Sub
 

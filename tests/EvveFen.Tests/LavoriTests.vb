@@ -83,6 +83,8 @@ Public Class LavoriTests
         Assert.Equal({&HFF, &HFE}, IO.File.ReadAllBytes(nome).Take(2).Select(Function(b) CInt(b)))
         Dim stringhe = XDocument.Load(nome).Root.Elements("lexicon_string").ToList()
         Assert.Equal({"1:Avvio:2=en:Start,3=ru:Пуск", "4:Fine:5=de:Ende"}, stringhe.Select(Function(s) s.@id & ":" & s.<text>.Value & ":" & String.Join(",", s...<translation>.Select(Function(t) t.@id & "=" & t.@lang & ":" & t.<text>.Value))))
+        ' Un file che non si può scrivere viene segnalato
+        Assert.StartsWith("Errore scrittura file", Assert.Single(Messaggi(Sub() Chiama(f, "EsportaXml", IO.Path.GetTempPath()))))
     End Sub
 
     <Fact>

@@ -53,7 +53,7 @@ Public Class RegoleTests
     End Sub
 
     <Fact>
-    Public Sub Database_ErroriDiLettura()
+    Public Sub Database_ErroriDiLetturaEScrittura()
         Dim f = NuovoForm()
         f.ImportaXml(Lessico({"Avvio"}))
         ' Un database con una chiave ripetuta non si apre e la tabella caricata resta quella da salvare
@@ -61,6 +61,14 @@ Public Class RegoleTests
         Assert.Single(Messaggi(AddressOf f.tsbApriDatabase.PerformClick))
         Messaggi(AddressOf f.tsbSalvaDatabase.PerformClick)
         Assert.Equal({"Avvio"}, XDocument.Load(Lavoro("EvveFenDB.xml")).Root.Elements("Traduzioni").Select(Function(t) t.<it>.Value))
+        ' Un database che non si può scrivere viene segnalato alla chiusura
+        IO.File.Delete(Lavoro("EvveFenDB.xml"))
+        IO.Directory.CreateDirectory(Lavoro("EvveFenDB.xml"))
+        Try
+            Assert.StartsWith("Errore scrittura file", Assert.Single(Messaggi(AddressOf f.Close)))
+        Finally
+            IO.Directory.Delete(Lavoro("EvveFenDB.xml"))
+        End Try
     End Sub
 
     <Fact>
