@@ -1304,7 +1304,7 @@ Public Class frmTraduzione
             ' Titolo
             .Title = "Selezionare il dizionario XML"
             ' Estensione
-            .DefaultExt = "XML|*.xml"
+            .DefaultExt = "xml"
             ' Imposto il file di default
             .FileName = "Dizionario.xml"
 
@@ -1781,7 +1781,7 @@ Public Class frmTraduzione
             ' Titolo
             .Title = "Selezionare il BradarenTraslationDB da ubire"
             ' Estensione
-            .DefaultExt = "XML|*.xml"
+            .DefaultExt = "xml"
             ' Imposto il file di default
             .FileName = "*.xml"
 
