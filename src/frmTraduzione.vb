@@ -26,7 +26,7 @@ Public Class frmTraduzione
     ''' Each search kind keeps its own last text and the row where that text was first searched.
     ''' Both reset only when the search text differs.
     ''' </summary>
-    Private mintStartrigaStartWith As Integer
+    Private mintStartRigaStartWith As Integer
     Private mintStartRigaEndWith As Integer
     Private strTextFind As String
     Private strTextStartWith As String
@@ -62,7 +62,7 @@ Public Class frmTraduzione
                         Case TipoTrova.StartsWith
                             TrovaTesto_StartsWith()
                         Case TipoTrova.EndWith
-                            TrovaTesto_EndWit()
+                            TrovaTesto_EndsWith()
                         Case Else
                             TrovaTesto_Contains()
                     End Select
@@ -857,7 +857,7 @@ Public Class frmTraduzione
                 TrovaTesto_StartsWith()
 
             Case TipoTrova.EndWith
-                TrovaTesto_EndWit()
+                TrovaTesto_EndsWith()
 
             Case Else
                 TrovaTesto_Contains()
@@ -872,7 +872,7 @@ Public Class frmTraduzione
     ''' after the current one, so a second match in the current row is never reached. The wrap pass
     ''' covers rows from the top up to, but not including, the row where this search text was first
     ''' used. Example: with 10 rows and a first search from row 6, rows 7 to 9 are searched and then
-    ''' rows 0 to 5; row 6 itself is never tested. TrovaTesto_StartsWith and TrovaTesto_EndWit
+    ''' rows 0 to 5; row 6 itself is never tested. TrovaTesto_StartsWith and TrovaTesto_EndsWith
     ''' repeat this logic with their own state, so a change here belongs in all three.
     ''' </summary>
     Private Sub TrovaTesto_Contains()
@@ -979,7 +979,7 @@ Public Class frmTraduzione
                 If Not (strTextStartWith = tstbTrova.Text) Then
 
                     strTextStartWith = tstbTrova.Text
-                    mintStartrigaStartWith = .CurrentRow.Index
+                    mintStartRigaStartWith = .CurrentRow.Index
 
                 End If
 
@@ -1009,7 +1009,7 @@ Public Class frmTraduzione
                 Next
 
 
-                For intRowsIndex = 0 To mintStartrigaStartWith - 1
+                For intRowsIndex = 0 To mintStartRigaStartWith - 1
 
                     For intColumnsIndex = 0 To dgwTraduzioni.Columns.Count - 1
 
@@ -1041,7 +1041,7 @@ Public Class frmTraduzione
 
     End Sub
 
-    Private Sub TrovaTesto_EndWit()
+    Private Sub TrovaTesto_EndsWith()
 
         ' Verificare la presenza di un database caricato in memoria
         If Not dtTraduzioni Is Nothing Then
