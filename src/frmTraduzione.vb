@@ -306,11 +306,11 @@ Public Class frmTraduzione
 
         Dim newDataRow As Data.DataRow
         Dim Nodo_Translation As System.Xml.XmlElement
-        Dim Nodo_Meanings As Xml.XmlNode
+        Dim Nodo_Meaning As Xml.XmlNode
 
 
         ' Prendo il nodo Meaning dell'italiano
-        Nodo_Meanings = Nodo_lexicon_string.SelectSingleNode("meanings").ChildNodes(0)
+        Nodo_Meaning = Nodo_lexicon_string.SelectSingleNode("meanings").ChildNodes(0)
 
         ' Se il testo italiano è vuoto il record non serve
         If Nodo_lexicon_string.SelectSingleNode("text").InnerText.Trim <> String.Empty Then
@@ -339,7 +339,7 @@ Public Class frmTraduzione
             newDataRow("Key") = newDataRow("it").ToString.Replace(" ", System.Convert.ToChar(1))
 
             ' Importiamo le traduzioni presenti nel nodo
-            For Each Nodo_Translation In Nodo_Meanings.SelectSingleNode("translations").ChildNodes
+            For Each Nodo_Translation In Nodo_Meaning.SelectSingleNode("translations").ChildNodes
 
                 If Nodo_Translation.SelectSingleNode("text").InnerText.Trim <> String.Empty Then
 
@@ -393,8 +393,6 @@ Public Class frmTraduzione
             End Try
 
         End If
-
-        Nodo_Meanings = Nothing
 
     End Sub
 
