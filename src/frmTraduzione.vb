@@ -1148,16 +1148,15 @@ Public Class frmTraduzione
         Dim xmlElement_text As System.Xml.XmlElement
         Dim xmlElement_meanings As System.Xml.XmlElement
         Dim xmlElement_meaning As System.Xml.XmlElement
-        Dim xmlElement_text2 As System.Xml.XmlElement
+        Dim xmlElement_meaning_text As System.Xml.XmlElement
         Dim xmlElement_translations As System.Xml.XmlElement
         Dim xmlElement_translation As System.Xml.XmlElement
-        Dim xmlElement_text3 As System.Xml.XmlElement
+        Dim xmlElement_translation_text As System.Xml.XmlElement
 
         Dim lngIdTagXml As Integer = 0
         Dim xmlDeclaration As Xml.XmlDeclaration
 
         ' create declaration 
-        xmlDoc = New System.Xml.XmlDocument()
         ' XmlDocument.Save writes the file in the encoding named here.
         xmlDeclaration = xmlDoc.CreateXmlDeclaration("1.0", "UTF-16", String.Empty)
         xmlDoc.AppendChild(xmlDeclaration)
@@ -1200,9 +1199,9 @@ Public Class frmTraduzione
                 Xml_Attribute.Value = "0"
                 xmlElement_meaning.Attributes.Append(Xml_Attribute)
 
-                xmlElement_text2 = xmlDoc.CreateElement("text")
-                xmlElement_text2.InnerText = "No meaning defined"
-                xmlElement_meaning.AppendChild(xmlElement_text2)
+                xmlElement_meaning_text = xmlDoc.CreateElement("text")
+                xmlElement_meaning_text.InnerText = "No meaning defined"
+                xmlElement_meaning.AppendChild(xmlElement_meaning_text)
 
                 xmlElement_translations = xmlDoc.CreateElement("translations")
                 xmlElement_meaning.AppendChild(xmlElement_translations)
@@ -1228,10 +1227,10 @@ Public Class frmTraduzione
                         Xml_Attribute.Value = langToLexicon(.Columns(lngIndexColumn).ColumnName)
                         xmlElement_translation.Attributes.Append(Xml_Attribute)
 
-                        xmlElement_text3 = xmlDoc.CreateElement("text")
-                        xmlElement_text3.InnerText = (.Rows(lngIndexRow)(lngIndexColumn)).ToString
+                        xmlElement_translation_text = xmlDoc.CreateElement("text")
+                        xmlElement_translation_text.InnerText = (.Rows(lngIndexRow)(lngIndexColumn)).ToString
 
-                        xmlElement_translation.AppendChild(xmlElement_text3)
+                        xmlElement_translation.AppendChild(xmlElement_translation_text)
 
                     End If
 
