@@ -15,8 +15,8 @@ Public Class frmTraduzione
     Private WithEvents dgtb As DataGridViewTextBoxEditingControl
 
     ''' <summary>
-    ''' SalvaDatabase writes the same file name as a literal. Both must stay equal, or opening the
-    ''' database will not find what autosave wrote.
+    ''' The database file in the working folder, opened by tsbApriDatabase_Click and written by
+    ''' SalvaDatabase.
     ''' </summary>
     Private Const mcstNomeDatabase As String = "EvveFenDB.xml"
 
@@ -546,7 +546,7 @@ Public Class frmTraduzione
         Dim strDatabasePathFileName As String
 
         ' cerco il database nella cartella di lavoro
-        strDatabasePathFileName = GetWorkingFolder() & "\" & "EvveFenDB.xml"
+        strDatabasePathFileName = GetWorkingFolder() & "\" & mcstNomeDatabase
 
         If Not (dtTraduzioni Is Nothing) Then
 
