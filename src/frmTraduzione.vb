@@ -334,9 +334,8 @@ Public Class frmTraduzione
 
             ' Key is the Italian text with every space replaced by the character with code 1. For
             ' example, "Avvio ciclo" becomes "Avvio", that character, then "ciclo". Equal Italian
-            ' texts therefore always give equal keys. The name "Key" reaches the key column
-            ' because DataTable column lookup falls back to a case-insensitive match.
-            newDataRow("Key") = newDataRow("it").ToString.Replace(" ", System.Convert.ToChar(1))
+            ' texts therefore always give equal keys.
+            newDataRow("key") = newDataRow("it").ToString.Replace(" ", System.Convert.ToChar(1))
 
             ' Importiamo le traduzioni presenti nel nodo
             For Each Nodo_Translation In Nodo_Meaning.SelectSingleNode("translations").ChildNodes
@@ -1726,7 +1725,7 @@ Public Class frmTraduzione
 
                                 ' The key in the merged file is ignored and rebuilt from the
                                 ' Italian text, as on import.
-                                .Item("Key") = .Item("it").ToString.Replace(" ", System.Convert.ToChar(1))
+                                .Item("key") = .Item("it").ToString.Replace(" ", System.Convert.ToChar(1))
 
 
                                 Try ' aggiungiamo il record al datatable
