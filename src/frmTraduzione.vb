@@ -1762,9 +1762,9 @@ Public Class frmTraduzione
     Private Sub dgwTraduzioni_RowEnter(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgwTraduzioni.RowEnter
 
 
-        ' The string index plus 1 is added numerically, giving a 1-based position: RowIndex 4
-        ' shows "5 di N". N is the table row count, so the new-entry row shows one past it.
-        slblRiga.Text = (e.RowIndex.ToString + 1).ToString & " di " & dtTraduzioni.Rows.Count.ToString
+        ' A 1-based position: RowIndex 4 shows "5 di N". N is the table row count, so the
+        ' new-entry row shows one past it.
+        slblRiga.Text = (e.RowIndex + 1).ToString & " di " & dtTraduzioni.Rows.Count.ToString
 
 
     End Sub
