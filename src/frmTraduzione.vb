@@ -11,9 +11,6 @@ Public Class frmTraduzione
     ''' </summary>
     Private dtTraduzioni As Data.DataTable
 
-
-    Private WithEvents dgtb As DataGridViewTextBoxEditingControl
-
     ''' <summary>
     ''' The database file in the working folder, opened by tsbApriDatabase_Click and written by
     ''' SalvaDatabase.
